@@ -428,7 +428,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
                 AddTxtHeader(GlShow, "Qty.")
                 AddTxtHeader(GlShow, "DisCount")
                 AddTxtHeader(GlShow, "Total Cost (Exc.Vat)", "TotalCostExcludeVAT")
-                AddTxtHeader(GlShow, "VAT")
+                AddTxtHeader(GlShow, "Vat.")
                 AddTxtHeader(GlShow, "Total Cost (Inc.Vat)", "TotalCostIncludeVAT")
                 If Select_Type = Report_Document.TransferIn Then
                     AddTxtHeader(GlShow, "From Location")
