@@ -21,7 +21,7 @@ Public Class ClsFunction
             Call AddFieldDataInCbo(Cbo, "--  All --", "-1", 0, False)
         End If
         If Cbo.Items.Count > 0 Then
-            If List > -1 Then
+            If Not IsNumeric(List) OrElse List > -1 Then
                 Select Case TypeList
                     Case _TypeList.Index
                         Cbo.SelectedIndex = List
