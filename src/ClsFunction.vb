@@ -107,7 +107,7 @@ Public Class ClsFunction
     Public Sub MessageBox(ByVal msg As String, ByVal page As Object)
         ' page is late bound and must expose RegisterClientScriptBlock. The block is keyed
         ' "OnLoad", so a second call in the same request adds nothing.
-        page.RegisterClientScriptBlock("OnLoad", "<SCRIPT>alert('" & msg & "');</SCRIPT>")
+        page.RegisterClientScriptBlock("OnLoad", "<SCRIPT>alert('" & System.Web.HttpUtility.JavaScriptStringEncode(msg) & "');</SCRIPT>")
     End Sub
 
 End Class

@@ -22,6 +22,10 @@ Public Class ClsFunctionTests
         Func.AddDataTableIntoCbo(Items(), Cbo, "Name", "ID", "2", False, ClsFunction._TypeList.Index)
         Assert.Equal(3, Cbo.Items.Count)
         Assert.Equal("Item 3", Cbo.SelectedItem.Text)
+
+        Cbo = New DropDownList
+        Func.AddDataTableIntoCbo(Items(), Cbo, "ID", "Name", "Item 1", False, ClsFunction._TypeList.Value)
+        Assert.Equal("Item 1", Cbo.SelectedValue)
     End Sub
 
     <Fact>
@@ -69,5 +73,19 @@ Public Class ClsFunctionTests
         Dim Page As New System.Web.UI.Page
         Func.MessageBox("Saved", Page)
         Assert.True(Page.ClientScript.IsClientScriptBlockRegistered("OnLoad"))
+
+        Dim Recorder As New ScriptRecorder
+        Func.MessageBox("It's <b>done</b>" & vbCrLf & "</SCRIPT>", Recorder)
+        Dim Text As String = Recorder.Script.Substring(15, Recorder.Script.Length - 27)
+        Assert.Equal("<SCRIPT>alert('" & Text & "');</SCRIPT>", Recorder.Script)
+        Assert.Equal(-1, Text.IndexOfAny({"'"c, "<"c, ">"c, ChrW(13), ChrW(10)}))
     End Sub
+
+    ''' <summary>Takes the script block that MessageBox registers, as a page does.</summary>
+    Public Class ScriptRecorder
+        Public Script As String
+        Public Sub RegisterClientScriptBlock(ByVal Key As String, ByVal Script As String)
+            Me.Script = Script
+        End Sub
+    End Class
 End Class
