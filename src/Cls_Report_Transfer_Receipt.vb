@@ -398,7 +398,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
         GlShow.Tables(1).Columns.Clear()
         GlShow.Tables(1).Rows.Clear()
         Select Case Select_Type
-            Case 1, 2, 3
+            Case Report_Document.Perchase, Report_Document.ReceivFromPO, Report_Document.Receipt
 
                 AddTxtHeader(GlShow, "DocumentDate")
                 AddTxtHeader(GlShow, "DocumentNumber")
@@ -416,7 +416,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
                 AddTxtHeader(GlShow, "TotalCost(Inc.Vat)", "TotalCostIncludeVAT")
                 AddTxtHeader(GlShow, "VendorName")
                 AddTxtHeader(GlShow, "Remark")
-            Case 4, 5
+            Case Report_Document.TransferIn, Report_Document.TransferOut
 
                 AddTxtHeader(GlShow, "DocumentDate")
                 AddTxtHeader(GlShow, "DocumentNumber")
@@ -436,7 +436,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
                     AddTxtHeader(GlShow, "To Location")
                 End If
                 AddTxtHeader(GlShow, "Remark")
-            Case 6
+            Case Report_Document.ReduceDecrease
                 AddTxtHeader(GlShow, "DocumentDate")
                 AddTxtHeader(GlShow, "DocumentTypeName")
                 AddTxtHeader(GlShow, "DocumentNumber")
@@ -472,7 +472,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
         GlShow.Tables(1).Rows.Clear()
         Select Case Select_Type
 
-            Case 4, 5
+            Case Report_Document.TransferIn, Report_Document.TransferOut
                 AddTxtHeader(GlShow, "MaterialCode")
                 AddTxtHeader(GlShow, "MaterialName")
                 AddTxtHeader(GlShow, "DocumentDate")
@@ -491,7 +491,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
                     AddTxtHeader(GlShow, "To Location")
                 End If
                 AddTxtHeader(GlShow, "Remark")
-            Case 1, 2, 3
+            Case Report_Document.Perchase, Report_Document.ReceivFromPO, Report_Document.Receipt
                 AddTxtHeader(GlShow, "MaterialCode")
                 AddTxtHeader(GlShow, "MaterialName")
                 AddTxtHeader(GlShow, "DocumentNumber")
@@ -508,7 +508,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
                 AddTxtHeader(GlShow, "TotalCost(Inc.Vat)", "TotalCostIncludeVAT")
                 AddTxtHeader(GlShow, "VendorName")
                 AddTxtHeader(GlShow, "Remark")
-            Case 6
+            Case Report_Document.ReduceDecrease
                 AddTxtHeader(GlShow, "MaterialCode")
                 AddTxtHeader(GlShow, "MaterialName")
                 AddTxtHeader(GlShow, "DocumentDate")
@@ -555,7 +555,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
 
         Select Case Select_Type
 
-            Case 4, 5
+            Case Report_Document.TransferIn, Report_Document.TransferOut
                 AddTxtHeader(GlShow, "DocumentNumber")
                 If Select_Type = Report_Document.TransferIn Then AddTxtHeader(GlShow, "ReferenceDocumentNumber")
                 AddTxtHeader(GlShow, "DocumentDate")
@@ -574,7 +574,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
                     AddTxtHeader(GlShow, "To Location")
                 End If
                 AddTxtHeader(GlShow, "Remark")
-            Case 1, 2, 3
+            Case Report_Document.Perchase, Report_Document.ReceivFromPO, Report_Document.Receipt
                 AddTxtHeader(GlShow, "DocumentNumber")
                 AddTxtHeader(GlShow, "DocumentDate")
                 AddTxtHeader(GlShow, "InvoiceReference")
@@ -591,7 +591,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
                 AddTxtHeader(GlShow, "TotalCost(Inc.Vat)", "TotalCostIncludeVAT")
                 AddTxtHeader(GlShow, "VendorName")
                 AddTxtHeader(GlShow, "Remark")
-            Case 6
+            Case Report_Document.ReduceDecrease
                 AddTxtHeader(GlShow, "DocumentNumber")
                 AddTxtHeader(GlShow, "DocumentDate")
                 AddTxtHeader(GlShow, "DocumentTypeName")
