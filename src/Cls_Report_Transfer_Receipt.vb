@@ -721,8 +721,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
         ReturnDataSet.Clear()
         Dim Dtstart As DateTime
         Dim Dtend As DateTime
-        Dim str() As String = New String(2) {}
-        str = StartDateText.Split("/"c)
+        Dim str() As String = StartDateText.Split("/"c)
         Dtstart = New DateTime(CInt(str(2)), CInt(str(1)), CInt(str(0)))
         str = EndDateText.Split("/"c)
         Dtend = New DateTime(CInt(str(2)), CInt(str(1)), CInt(str(0)))
