@@ -10,7 +10,7 @@ Partial Public Class Cls_Report_Transfer_Receipt
     Const Perchase_Document As String = "1"
     Private ClsSql As New ClsSql
     Private ClsFunc As New ClsFunction
-    Private StatusId As String = Receive_PO
+    Private StatusId As String = "2"
     Private Dbutil As New CDBUtil
     Public WriteOnly Property [Status]() As String
         Set(ByVal StrStatus As String)
