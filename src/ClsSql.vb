@@ -94,7 +94,7 @@ Public Class ClsSql
     ''' untouched. It must run before ChangeHeader for the offset to take effect.
     ''' </summary>
     Public Function SearchYearSetting(ByVal ObjConn As OdbcConnection) As String
-        Dim Dt As New DataTable
+        Dim Dt As DataTable
         Dim Str As String
         Str = " Select YearSetting From Property "
         Dt = Dbutil.List(Str, ObjConn)
@@ -123,8 +123,7 @@ Public Class ClsSql
        " From " & _
        " ProductLevel  " & _
        " where(ProductLevelID =" & ProductLevelID & ")"
-        Dim dt As New DataTable
-        dt = Dbutil.List(strSql, Objconn)
+        Dim dt As DataTable = Dbutil.List(strSql, Objconn)
         If dt.Rows.Count > 0 Then
             ' Returns the first row's IpAddress. When no level matches, it returns -1 converted to
             ' "-1".
@@ -283,7 +282,7 @@ Public Class ClsSql
                 " Where md.Deleted=0  and mg.MaterialGroupID=md.MaterialGroupID And mg.Deleted=0"
         ' MaterialGroupID is parsed with CDbl. "-1" lists all groups, and non-numeric text throws.
         If CDbl(MaterialGroupID) > -1 Then
-            Str = Str & " And md.MaterialGroupID=" & (MaterialGroupID)
+            Str = Str & " And md.MaterialGroupID=" & MaterialGroupID
         End If
         Str = Str & " Order by md.MaterialDeptName "
 
@@ -353,7 +352,7 @@ Public Class ClsSql
     End Sub
 
     Public Function SearchStaffName(ByVal ObjConn As OdbcConnection, ByVal StaffID As String) As String
-        Dim Dt As New DataTable
+        Dim Dt As DataTable
         Dim str As String
 
         str = " Select StaffFirstName,StafflastName " & _
@@ -373,7 +372,7 @@ Public Class ClsSql
     ''' </summary>
     Public Function SearchDocumentTypeIDAddReduce(ByVal ObjCnn As OdbcConnection) As String
         Dim Str As String = ""
-        Dim strsql As String, dt As New DataTable, i As Integer
+        Dim strsql As String, dt As DataTable, i As Integer
         strsql = "select DocumentTypeID from documenttype where IsAddReduceDoc=1 and Deleted=0 group by DocumentTypeID"
         dt = Dbutil.List(strsql, ObjCnn)
         If dt.Rows.Count > 0 Then
