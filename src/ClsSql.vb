@@ -177,11 +177,10 @@ Public Class ClsSql
         Return Dbutil.List(Str, ObjConn)
     End Function
     Public Function SearchVendorShopID(ByVal objCnn As Odbc.OdbcConnection, ByVal VendorID As Integer) As Integer
-        Select Case VendorID
-            ' -1 returns at once without querying. An unknown vendor also yields -1.
-            Case -1
-                Return -1
-        End Select
+        ' -1 returns at once without querying. An unknown vendor also yields -1.
+        If VendorID = -1 Then
+            Return -1
+        End If
         Dim strsql As String, dt As DataTable
         strsql = "select ShopID from vendors "
         strsql &= " where VendorID=" & VendorID
