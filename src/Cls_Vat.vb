@@ -18,7 +18,7 @@ Public Class Cls_Vat
     Private _ShopAdd1 As String
     Private _ShopAdd2 As String
     Private _ShopCity As String
-    Private _ShopProvice As Integer
+    Private _ShopProvince As Integer
     Private _ShopZipCode As String
     Private _ShopTelephone As String
     Private _ShopFax As String
@@ -104,15 +104,14 @@ Public Class Cls_Vat
         End Set
     End Property
     ''' <summary>
-    ''' The property is named ShopProvince but reads and writes _ShopProvice, so rename both
-    ''' together. The value is an Integer, not a name.
+    ''' The value is an Integer, not a name.
     ''' </summary>
     Public Property ShopProvince() As Integer
         Get
-            Return _ShopProvice
+            Return _ShopProvince
         End Get
         Set(ByVal value As Integer)
-            _ShopProvice = value
+            _ShopProvince = value
         End Set
     End Property
     ''' <summary>
